@@ -10,7 +10,7 @@ Imports System
 ''' Interaction logic for MainWindow.xaml
 ''' </summary>
 Partial Public Class MainWindow
-    Inherits Microsoft.Windows.Controls.Ribbon.RibbonWindow
+    Inherits System.Windows.Controls.Ribbon.RibbonWindow
 
     ''' <summary>
     ''' MarshalAs Bool maps the parameter to the 4-byte Win32 BOOL that DwmIsCompositionEnabled
