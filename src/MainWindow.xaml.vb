@@ -820,4 +820,44 @@ Partial Public Class MainWindow
         RichTextBox1.FontWeight = FontWeights.Normal
     End Sub
 
+    ''' <summary>
+    ''' A copy of all the text of RichTextBox1, with its formatting, laid out in pages of the size
+    ''' that Print1 holds, so Print_Click prints what PrintPreview_Click shows and RichTextBox1 is
+    ''' left as it was.
+    ''' </summary>
+    Private Function PrintedText() As Documents.FlowDocument
+        Dim doc As New Documents.FlowDocument
+        Dim ms As New MemoryStream
+        Dim r As New Documents.TextRange(RichTextBox1.Document.ContentStart, RichTextBox1.Document.ContentEnd)
+        r.Save(ms, DataFormats.Xaml)
+        ms.Position = 0
+        r = New Documents.TextRange(doc.ContentStart, doc.ContentEnd)
+        r.Load(ms, DataFormats.Xaml)
+        doc.PageWidth = Print1.PrintableAreaWidth
+        doc.PageHeight = Print1.PrintableAreaHeight
+        ' One column across the page, as in the window.
+        doc.ColumnWidth = doc.PageWidth
+        Return doc
+    End Function
+
+    Private Sub Print_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles Print.Click
+        If Print1.ShowDialog() = True Then
+            Print1.PrintDocument(CType(PrintedText(), Documents.IDocumentPaginatorSource).DocumentPaginator, Title)
+        End If
+    End Sub
+
+    Private Sub PrintPreview_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles PrintPreview.Click
+        Dim preview As New Window
+        preview.Title = "Print Preview"
+        preview.Content = New FlowDocumentPageViewer With {.Document = PrintedText()}
+        preview.Show()
+    End Sub
+
+    ''' <summary>
+    ''' Print1 keeps the printer, paper and orientation chosen here for the next print.
+    ''' </summary>
+    Private Sub PageSetup_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles PageSetup.Click
+        Print1.ShowDialog()
+    End Sub
+
 End Class
