@@ -201,7 +201,7 @@ Partial Public Class MainWindow
         sd.FileName = ""
         sd.DefaultExt = ".text"
 
-        sd.Filter = "Text Document|*.txt|Rich Text Format Document|.rtf|CS File|*.cs|Visual Basic Project File|*.vbproj|Visual Basic File|*.vb|XML Files|*.xml|XAML File|*.xaml|Hyper Text Markup Language|*.html|PHP File|*.php|Javascript Files|*.js|Java File|*.java|C# Files|*.cs|C/C++|*.c,*.h|ASP Files|*.asp|Visual Basic Res File|*.resx|All Files|*.*"
+        sd.Filter = "Text Document|*.txt|Rich Text Format Document|*.rtf|CS File|*.cs|Visual Basic Project File|*.vbproj|Visual Basic File|*.vb|XML Files|*.xml|XAML File|*.xaml|Hyper Text Markup Language|*.html|PHP File|*.php|Javascript Files|*.js|Java File|*.java|C# Files|*.cs|C/C++|*.c;*.h|ASP Files|*.asp|Visual Basic Res File|*.resx|All Files|*.*"
 
         ' If the dialog is cancelled, TextBox1 keeps the path it already held, so the write below
         ' goes to the last opened or saved file. With no path, File.Create raises, and under On
@@ -238,7 +238,7 @@ Partial Public Class MainWindow
 
         sdr.FileName = ""
         sdr.DefaultExt = ".txt"
-        sdr.Filter = "Text Files|*.txt|Rich Text Format Document|.rtf|CS File|*.cs|Visual Basic Project File|*.vbproj|Visual Basic File|*.vb|XML Files|*.xml|XAML File|*.xaml|Hyper Text Markup Language(HTML)|*.html|PHP File|*.php|Javascript Files|*.js|Java Files|*.java|C# Files|*.cs|C/C++|*.c,*.h|ASP Files|*.asp|Visual Basic Resource File|*.resx|All Files|*.*"
+        sdr.Filter = "Text Files|*.txt|Rich Text Format Document|*.rtf|CS File|*.cs|Visual Basic Project File|*.vbproj|Visual Basic File|*.vb|XML Files|*.xml|XAML File|*.xaml|Hyper Text Markup Language(HTML)|*.html|PHP File|*.php|Javascript Files|*.js|Java Files|*.java|C# Files|*.cs|C/C++|*.c;*.h|ASP Files|*.asp|Visual Basic Resource File|*.resx|All Files|*.*"
 
         ' On cancel the path is cleared and the current text is kept. ReadAllText then fails on
         ' the empty path and is skipped.
@@ -354,7 +354,7 @@ Partial Public Class MainWindow
 
         sdr.FileName = ""
         sdr.DefaultExt = ".txt"
-        sdr.Filter = "Text Document|*.txt|Rich Text Format Document|.rtf|CS File|*.cs|Visual Basic Project File|*.vbproj|Visual Basic File|*.vb|XML Files|*.xml|XAML File|*.xaml|Hyper Text Markup Language|*.html|PHP File|*.php|Javascript Files|*.js|Java File|*.java|C# Files|*.cs|C/C++|*.c,*.h|ASP Files|*.asp|Visual Basic Res File|*.resx|All Files|*.*"
+        sdr.Filter = "Text Document|*.txt|Rich Text Format Document|*.rtf|CS File|*.cs|Visual Basic Project File|*.vbproj|Visual Basic File|*.vb|XML Files|*.xml|XAML File|*.xaml|Hyper Text Markup Language|*.html|PHP File|*.php|Javascript Files|*.js|Java File|*.java|C# Files|*.cs|C/C++|*.c;*.h|ASP Files|*.asp|Visual Basic Res File|*.resx|All Files|*.*"
 
         If sdr.ShowDialog() = True Then
             TextBox1.Text = sdr.FileName
@@ -380,7 +380,7 @@ Partial Public Class MainWindow
         sd.FileName = ""
         sd.DefaultExt = ".text"
 
-        sd.Filter = "Text Document|*.txt|Rich Text Format Document|.rtf|CS File|*.cs|Visual Basic Project File|*.vbproj|Visual Basic File|*.vb|XML Files|*.xml|XAML File|*.xaml|Hyper Text Markup Language|*.html|PHP File|*.php|Javascript Files|*.js|Java File|*.java|C# Files|*.cs|C/C++|*.c,*.h|ASP Files|*.asp|Visual Basic Res File|*.resx|All Files|*.*"
+        sd.Filter = "Text Document|*.txt|Rich Text Format Document|*.rtf|CS File|*.cs|Visual Basic Project File|*.vbproj|Visual Basic File|*.vb|XML Files|*.xml|XAML File|*.xaml|Hyper Text Markup Language|*.html|PHP File|*.php|Javascript Files|*.js|Java File|*.java|C# Files|*.cs|C/C++|*.c;*.h|ASP Files|*.asp|Visual Basic Res File|*.resx|All Files|*.*"
 
         If sd.ShowDialog() = True Then
 
