@@ -203,12 +203,13 @@ Partial Public Class MainWindow
 
         sd.Filter = "Text Document|*.txt|Rich Text Format Document|*.rtf|CS File|*.cs|Visual Basic Project File|*.vbproj|Visual Basic File|*.vb|XML Files|*.xml|XAML File|*.xaml|Hyper Text Markup Language|*.html|PHP File|*.php|Javascript Files|*.js|Java File|*.java|C# Files|*.cs|C/C++|*.c;*.h|ASP Files|*.asp|Visual Basic Res File|*.resx|All Files|*.*"
 
-        ' If the dialog is cancelled, TextBox1 keeps the path it already held, so the write below
-        ' goes to the last opened or saved file. With no path, File.Create raises, and under On
-        ' Error Resume Next each following statement that depends on fs is skipped as it fails.
+        ' If the dialog is cancelled, nothing is written. Under On Error Resume Next, a failing
+        ' File.Create or Save is skipped, and the error left in Err is reported at the end.
         If sd.ShowDialog() = True Then
 
             TextBox1.Text = sd.FileName
+        Else
+            Exit Sub
         End If
 
         On Error Resume Next
@@ -225,6 +226,9 @@ Partial Public Class MainWindow
 
         fs.Close()
         fs.Dispose()
+        If Err.Number <> 0 Then
+            MsgBox("The file could not be saved.")
+        End If
 
     End Sub
 
@@ -385,6 +389,8 @@ Partial Public Class MainWindow
         If sd.ShowDialog() = True Then
 
             TextBox1.Text = sd.FileName
+        Else
+            Exit Sub
         End If
 
         On Error Resume Next
@@ -396,6 +402,9 @@ Partial Public Class MainWindow
 
         fs.Close()
         fs.Dispose()
+        If Err.Number <> 0 Then
+            MsgBox("The file could not be saved.")
+        End If
 
     End Sub
 
