@@ -84,8 +84,9 @@ Partial Public Class MainWindow
         ' this runs again on every switch back to the window, not only at startup.
         On Error Resume Next
         ' On a first run the Easypad key does not exist until the CreateSubKey call further down,
-        ' so this read raises and is skipped; Spacing then keeps its empty XAML text.
-        Spacing.Text = My.Computer.Registry.CurrentUser.OpenSubKey("Software", True).OpenSubKey("Cyratra Prinevex", True).OpenSubKey("Easypad", True).GetValue("Spacing", "1")
+        ' so this read raises and is skipped; Spacing then keeps its empty XAML text. Once Spacing
+        ' holds a value, later activations keep it, so a change the user made is not reverted.
+        If Spacing.Text = "" Then Spacing.Text = My.Computer.Registry.CurrentUser.OpenSubKey("Software", True).OpenSubKey("Cyratra Prinevex", True).OpenSubKey("Easypad", True).GetValue("Spacing", "1")
         ' LineHeight is in device-independent units of 1/96 inch, not a multiple of the font size:
         ' "1" gives 1 unit and "24" gives 24. Under the default MaxHeight stacking strategy, a
         ' value below a line's own height leaves that line unchanged. Text that does not convert
