@@ -245,18 +245,23 @@ Partial Public Class MainWindow
         sdr.DefaultExt = ".txt"
         sdr.Filter = "Text Files|*.txt|Rich Text Format Document|*.rtf|CS File|*.cs|Visual Basic Project File|*.vbproj|Visual Basic File|*.vb|XML Files|*.xml|XAML File|*.xaml|Hyper Text Markup Language(HTML)|*.html|PHP File|*.php|Javascript Files|*.js|Java Files|*.java|C# Files|*.cs|C/C++|*.c;*.h|ASP Files|*.asp|Visual Basic Resource File|*.resx|All Files|*.*"
 
-        ' On cancel the path is cleared and the current text is kept. ReadAllText then fails on
-        ' the empty path and is skipped.
+        ' On cancel the path is cleared and the current text is kept. The text is also kept when
+        ' the file cannot be read.
         If sdr.ShowDialog() = True Then
             TextBox1.Text = sdr.FileName
-            RichTextBox1.Document.Blocks.Clear()
 
         Else
             TextBox1.Text = ""
+            Exit Sub
         End If
         a = TextBox1.Text
         On Error Resume Next
         reader = My.Computer.FileSystem.ReadAllText(a)
+        If Err.Number <> 0 Then
+            MsgBox("The file could not be opened.")
+            Exit Sub
+        End If
+        RichTextBox1.Document.Blocks.Clear()
         On Error Resume Next
         ' The whole file goes into one Run in one Paragraph, so paragraph-level settings apply to
         ' all of it. The text carries no formatting of its own and follows the control-level font,
@@ -363,13 +368,18 @@ Partial Public Class MainWindow
 
         If sdr.ShowDialog() = True Then
             TextBox1.Text = sdr.FileName
-            RichTextBox1.Document.Blocks.Clear()
         Else
             TextBox1.Text = ""
+            Exit Sub
         End If
         a = TextBox1.Text
         On Error Resume Next
         reader = My.Computer.FileSystem.ReadAllText(a)
+        If Err.Number <> 0 Then
+            MsgBox("The file could not be opened.")
+            Exit Sub
+        End If
+        RichTextBox1.Document.Blocks.Clear()
         On Error Resume Next
         RichTextBox1.Document.Blocks.Add(New Documents.Paragraph(New Documents.Run(reader)))
 
