@@ -635,7 +635,7 @@ Partial Public Class MainWindow
     ''' Stored as "Aqua", not "Aquamarine", because MainWindow_Activated compares against this exact
     ''' string. Each theme handler below must write a string that has a matching branch there.
     ''' </summary>
-    Private Sub blue12_Checked(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles Aquamarine2.Checked
+    Private Sub Aquamarine2_Checked(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles Aquamarine2.Checked
         Ribbon.Background = Brushes.Aquamarine
         Me.Background = Brushes.Aquamarine
         My.Computer.Registry.CurrentUser.OpenSubKey("Software", True).OpenSubKey("Cyratra Prinevex", True).OpenSubKey("Easypad", True).SetValue("Ribbon Theme", "Aqua", Microsoft.Win32.RegistryValueKind.String)
