@@ -37,7 +37,7 @@ Partial Public Class MainWindow
 
     Private mExtendedFrameMargins As MARGINS
     Private Print1 As New PrintDialog
-    Private x As System.Windows.Shell.JumpList
+    Private JumpList1 As System.Windows.Shell.JumpList
     Dim _icon As Boolean
     Public cxRightWidth As Int32
 
