@@ -238,7 +238,6 @@ Partial Public Class MainWindow
     End Sub
     Private Sub Open_Click(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Open.Click
         Dim sdr As New OpenFileDialog
-        Dim a As String
         Dim reader As String
 
         sdr.FileName = ""
@@ -254,9 +253,8 @@ Partial Public Class MainWindow
             TextBox1.Text = ""
             Exit Sub
         End If
-        a = TextBox1.Text
         On Error Resume Next
-        reader = My.Computer.FileSystem.ReadAllText(a)
+        reader = My.Computer.FileSystem.ReadAllText(TextBox1.Text)
         If Err.Number <> 0 Then
             MsgBox("The file could not be opened.")
             Exit Sub
@@ -359,7 +357,6 @@ Partial Public Class MainWindow
     ''' </summary>
     Private Sub MenuOpen_Click(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles MenuOpen.Click
         Dim sdr As New OpenFileDialog
-        Dim a As String
         Dim reader As String
 
         sdr.FileName = ""
@@ -372,9 +369,8 @@ Partial Public Class MainWindow
             TextBox1.Text = ""
             Exit Sub
         End If
-        a = TextBox1.Text
         On Error Resume Next
-        reader = My.Computer.FileSystem.ReadAllText(a)
+        reader = My.Computer.FileSystem.ReadAllText(TextBox1.Text)
         If Err.Number <> 0 Then
             MsgBox("The file could not be opened.")
             Exit Sub
