@@ -238,7 +238,7 @@ Partial Public Class MainWindow
     End Sub
     Private Sub Open_Click(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Open.Click
         Dim sdr As New OpenFileDialog
-        Dim reader As String
+        Dim fileText As String
 
         sdr.FileName = ""
         sdr.DefaultExt = ".txt"
@@ -254,7 +254,7 @@ Partial Public Class MainWindow
             Exit Sub
         End If
         On Error Resume Next
-        reader = My.Computer.FileSystem.ReadAllText(TextBox1.Text)
+        fileText = My.Computer.FileSystem.ReadAllText(TextBox1.Text)
         If Err.Number <> 0 Then
             MsgBox("The file could not be opened.")
             Exit Sub
@@ -264,7 +264,7 @@ Partial Public Class MainWindow
         ' The whole file goes into one Run in one Paragraph, so paragraph-level settings apply to
         ' all of it. The text carries no formatting of its own and follows the control-level font,
         ' size and colour.
-        RichTextBox1.Document.Blocks.Add(New Documents.Paragraph(New Documents.Run(reader)))
+        RichTextBox1.Document.Blocks.Add(New Documents.Paragraph(New Documents.Run(fileText)))
 
     End Sub
 
@@ -357,7 +357,7 @@ Partial Public Class MainWindow
     ''' </summary>
     Private Sub MenuOpen_Click(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles MenuOpen.Click
         Dim sdr As New OpenFileDialog
-        Dim reader As String
+        Dim fileText As String
 
         sdr.FileName = ""
         sdr.DefaultExt = ".txt"
@@ -370,14 +370,14 @@ Partial Public Class MainWindow
             Exit Sub
         End If
         On Error Resume Next
-        reader = My.Computer.FileSystem.ReadAllText(TextBox1.Text)
+        fileText = My.Computer.FileSystem.ReadAllText(TextBox1.Text)
         If Err.Number <> 0 Then
             MsgBox("The file could not be opened.")
             Exit Sub
         End If
         RichTextBox1.Document.Blocks.Clear()
         On Error Resume Next
-        RichTextBox1.Document.Blocks.Add(New Documents.Paragraph(New Documents.Run(reader)))
+        RichTextBox1.Document.Blocks.Add(New Documents.Paragraph(New Documents.Run(fileText)))
 
     End Sub
 
